@@ -30,7 +30,7 @@ Public Class frmMain
 
     Private Sub btnFun_Click() Handles btnFun.Click
         ' A failing statement is skipped and the next one runs, so install and uninstall carry on
-        ' past errors. Only the file check below reports one.
+        ' past errors. Install then reports that one failed; uninstall only through the file check below.
         On Error Resume Next
         Dim nwpath As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.ProgramFiles, "BrineNex")
         If Not IO.Directory.Exists(nwpath) Then IO.Directory.CreateDirectory(nwpath)
@@ -45,6 +45,10 @@ Public Class frmMain
             ACR.SetValue(Nothing, """" & nwpath & """ ""%1""", RegistryValueKind.String)
             ACR.Close()
 
+            If Err.Number <> 0 Then
+                MessageBox.Show("Failed to install at " & vbCrLf & nwpath & vbCrLf & "Please try again later !", "Autorun Cleaner", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
             MessageBox.Show("Autorun Cleaner has been installed at" & vbCrLf & nwpath & vbCrLf & "Now you can scan drives.", "Autorun Cleaner", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Application.Exit()
         Else

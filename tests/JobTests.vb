@@ -69,6 +69,20 @@ Public Class JobTests
         Assert.False(Directory.Exists(key))
     End Sub
 
+    ' A file where the key's folder belongs makes creating the key fail, as it does without rights.
+    <Fact>
+    Sub InstallThatCannotCreateTheKeyReportsItAndStaysOpen()
+        Directory.CreateDirectory(Path.Combine(dir, "registry", "ClassesRoot"))
+        File.WriteAllText(Path.Combine(dir, "registry", "ClassesRoot", "drive"), "")
+        Dim installer = Start("")
+        Click("^Install$")
+        Click("^OK$")
+        Dim folder = Path.Combine(FileIO.SpecialDirectories.ProgramFiles, "BrineNex")
+        Dim stayed = Not installer.WaitForExit(3000)
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Assert.True(stayed)
+    End Sub
+
     <Fact>
     Sub AboutLinkOpensTheAboutWindow()
         Start("")
