@@ -3,7 +3,7 @@ Imports IO = System.IO
 
 Module modMain
     Public Sub Main()
-        Dim flag As Boolean
+        Dim threatFound As Boolean
         ' Several arguments are taken as drive paths as given. A single argument is the quoted %1
         ' from the shell verb. With none, the install form opens.
         If My.Application.CommandLineArgs.Count > 1 Then
@@ -35,7 +35,7 @@ Module modMain
                                 If IO.File.Exists(IO.Path.GetFullPath(IO.Path.Combine(name, nms(0).Trim))) Then
                                     ' A drive is added once per matching line, so it can appear
                                     ' more than once.
-                                    flag = True : nf &= name & " "
+                                    threatFound = True : nf &= name & " "
                                 Else
                                     nfa &= name & " "
                                 End If
@@ -46,7 +46,7 @@ Module modMain
                         atnf &= name & " "
 
                     End If
-                    flag = False
+                    threatFound = False
                 Next
 
                 If nf.Length > 0 Then rpt = "Harmful autorun.in FOUND at " & nf
@@ -91,12 +91,12 @@ Module modMain
                             nms = ln.Split("=")
                             nms = nms(1).Split(";")
                             If IO.File.Exists(IO.Path.GetFullPath(IO.Path.Combine(name, nms(0).Trim))) Then
-                                flag = True
+                                threatFound = True
                             End If
                         End If
                     Next
                     IO.File.Delete(path)
-                    If Not flag Then
+                    If Not threatFound Then
                         MessageBox.Show("Non Infectious autorun.inf Cleaned at " & name & vbCrLf & "Unplug and Plug again this drive !", "Autorun Cleaner", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Else
                         MessageBox.Show("Threats Cleaned at " & name & vbCrLf & "Unplug and Plug again this drive !", "Autorun Cleaner", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -113,7 +113,7 @@ Module modMain
             Catch ee As Exception
                 MsgBox(ee.Message, MsgBoxStyle.Critical, ee.Source)
             End Try
-            flag = False
+            threatFound = False
         Else
             frmMain.ShowDialog()
         End If
