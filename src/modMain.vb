@@ -23,8 +23,7 @@ Module modMain
                         ' Clears read-only, hidden and system so the read and the Delete below do
                         ' not fail.
                         IO.File.SetAttributes(path, IO.FileAttributes.Normal)
-                        Dim s() As String = IO.File.ReadAllLines(path)
-                        For Each ln In s
+                        For Each ln In IO.File.ReadAllLines(path)
                             ln = ln.Trim
                             If ln.Contains(".exe") Then
                                 ' Takes the text between the first and second '=' and cuts it at
@@ -74,7 +73,7 @@ Module modMain
         ElseIf My.Application.CommandLineArgs.Count = 1 Then
             'Clean from path
             Try
-                Dim name = My.Application.CommandLineArgs(0).ToString
+                Dim name = My.Application.CommandLineArgs(0)
                 ' For E:\ the backslash before the closing quote escapes it, so the argument
                 ' arrives as E:" and index 2 holds that quote. Shorter input throws into the
                 ' Catch.
@@ -84,8 +83,7 @@ Module modMain
                 If IO.File.Exists(path) Then
                     IO.File.SetAttributes(path, IO.FileAttributes.Normal)
                     Dim nms() As String
-                    Dim s() As String = IO.File.ReadAllLines(path)
-                    For Each ln In s
+                    For Each ln In IO.File.ReadAllLines(path)
                         ln = ln.Trim
                         If ln.Contains(".exe") Then
                             nms = ln.Split("=")
